@@ -1,0 +1,51 @@
+Namespace UserDefault
+
+    Public Class cUserDefault
+
+        Public MYMK3D As New cMK3D
+        Dim WithEvents MyForm As Form
+        Dim MyKey As Integer
+
+        Public Sub ShowDirectX3DForm()
+
+            MyForm = New Form
+            MyForm.Show()
+
+        End Sub
+
+        Private Sub MyForm_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles MyForm.KeyPress
+
+            MyKey = AscW(e.KeyChar)
+
+        End Sub
+
+        Private Sub MyForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyForm.FormClosing
+
+            MyKey = 27
+            e.Cancel = True
+
+        End Sub
+
+        Public Function GetDirectX3DForm() As Form
+
+            Return MyForm
+
+        End Function
+
+        Public Function GetKeyAsci() As Integer
+
+            GetKeyAsci = MyKey
+            MyKey = 0
+
+        End Function
+
+        Public Sub DeleteDirectX3DForm()
+
+            MyForm.Dispose()
+            MyForm = Nothing
+
+        End Sub
+
+    End Class
+
+End Namespace

@@ -65,7 +65,7 @@ Public Class cMK3D
 
     Public Sub SetzeViewCam(ByVal RotX As Short, ByVal RotY As Short)
 
-        Dim X = RotX * Math.PI / 180, Y = RotY * Math.PI / 180
+        Dim X As Double = RotX * Math.PI / 180, Y As Double = RotY * Math.PI / 180
         BlickX = Math.Cos(X) * Math.Sin(Y)
         BlickY = Math.Cos(Y)
         BlickZ = Math.Sin(X) * Math.Sin(Y)

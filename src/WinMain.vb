@@ -90,8 +90,8 @@ Friend Module WinMain
         AddHandler MYUSER.MYMK3D.MyDeviceReset, AddressOf OnMyDeviceReset
 
         Do
-            ' 27 is the Escape key code; the current frame still finishes before the loop ends.
-            If (MYUSER.GetKeyAsci() = 27) Then
+            ' The current frame still finishes before the loop ends.
+            If (MYUSER.GetKeyAsci() = Keys.Escape) Then
                 Ende = True
             End If
             ' While the device is lost no frame is drawn; messages are still pumped so the window

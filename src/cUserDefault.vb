@@ -21,7 +21,7 @@ Namespace UserDefault
 
         Private Sub MyForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyForm.FormClosing
 
-            MyKey = 27
+            MyKey = Keys.Escape
             e.Cancel = True
 
         End Sub

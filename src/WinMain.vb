@@ -7,7 +7,7 @@ Imports Microsoft.DirectX
 Friend Module WinMain
 
     Public MYUSER As New cUserDefault
-    Public MyDeviceLoost As Boolean
+    Public MyDeviceLost As Boolean
     Dim MyMode As Boolean
     Dim Num As Integer
 
@@ -45,7 +45,7 @@ Friend Module WinMain
         Num = 0
 
     End Sub
-    Private Sub OnMyDeviceLoost(ByVal TheForm As Form)
+    Private Sub OnMyDeviceLost(ByVal TheForm As Form)
 
         KillAllVertexes()
         LöscheAlleSurfaces()
@@ -86,7 +86,7 @@ Friend Module WinMain
 
         InitAllVertexes()
 
-        AddHandler MYUSER.MYMK3D.MyDeviceLoost, AddressOf OnMyDeviceLoost
+        AddHandler MYUSER.MYMK3D.MyDeviceLost, AddressOf OnMyDeviceLost
         AddHandler MYUSER.MYMK3D.MyDeviceReset, AddressOf OnMyDeviceReset
 
         Do
@@ -96,7 +96,7 @@ Friend Module WinMain
             End If
             ' While the device is lost no frame is drawn; messages are still pumped so the window
             ' can be restored and the reset event can fire.
-            If MYUSER.MYMK3D.MyLoosed = False Then
+            If MYUSER.MYMK3D.DeviceLost = False Then
                 Try
                     MYUSER.MYMK3D.StartSynchronisation(False)
 
@@ -125,7 +125,7 @@ Friend Module WinMain
 
         ' Handlers are removed before the textures are freed, so a late reset event cannot reload
         ' them after teardown.
-        RemoveHandler MYUSER.MYMK3D.MyDeviceLoost, AddressOf OnMyDeviceLoost
+        RemoveHandler MYUSER.MYMK3D.MyDeviceLost, AddressOf OnMyDeviceLost
         RemoveHandler MYUSER.MYMK3D.MyDeviceReset, AddressOf OnMyDeviceReset
 
         KillAllVertexes()

@@ -2,9 +2,9 @@ Imports Microsoft.DirectX.Direct3D
 
 Public Class cMK3D
 
-    Public Event MyDeviceLoost(ByVal TheForm As Form)
+    Public Event MyDeviceLost(ByVal TheForm As Form)
     Public Event MyDeviceReset(ByVal TheForm As Form)
-    Public MyLoosed As Boolean
+    Public DeviceLost As Boolean
     Public camWeltPositionX, camWeltPositionY, camWeltPositionZ As Single
     Public camWeltPositionXBackup, camWeltPositionYBackup, camWeltPositionZBackup As Single
     Public camRotatedX, camRotatedY As Short
@@ -30,9 +30,9 @@ Public Class cMK3D
 
     Private Sub MyForm_Resize() Handles MyForm.Resize
 
-        If MyLoosed And MyForm.WindowState <> FormWindowState.Minimized Then
+        If DeviceLost And MyForm.WindowState <> FormWindowState.Minimized Then
             MyDevice.Reset()
-            MyLoosed = False
+            DeviceLost = False
             RaiseEvent MyDeviceReset(MyForm)
         End If
 
@@ -113,8 +113,8 @@ Public Class cMK3D
         Try
             MyDevice.Present()
         Catch ex As DeviceLostException
-            MyLoosed = True
-            RaiseEvent MyDeviceLoost(MyForm)
+            DeviceLost = True
+            RaiseEvent MyDeviceLost(MyForm)
             Throw
         End Try
         Do

@@ -11,7 +11,7 @@ Public Class WinMainTest
         MyOnEventUser()
         Assert.NotEqual(FormWindowState.Minimized, Zustand)
         Assert.Equal(2.02F, MYUSER.MYMK3D.camWeltPositionZ)
-        Assert.False(MYUSER.MYMK3D.MyLoosed)
+        Assert.False(MYUSER.MYMK3D.DeviceLost)
         Assert.Null(MYUSER.GetDirectX3DForm())
 
     End Sub

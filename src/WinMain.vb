@@ -91,7 +91,7 @@ Friend Module WinMain
 
         Do
             ' The current frame still finishes before the loop ends.
-            If (MYUSER.GetKeyAsci() = Keys.Escape) Then
+            If (MYUSER.GetKeyAscii() = Keys.Escape) Then
                 Ende = True
             End If
             ' While the device is lost no frame is drawn; messages are still pumped so the window

@@ -32,9 +32,9 @@ Namespace UserDefault
 
         End Function
 
-        Public Function GetKeyAsci() As Integer
+        Public Function GetKeyAscii() As Integer
 
-            GetKeyAsci = MyKey
+            GetKeyAscii = MyKey
             MyKey = 0
 
         End Function
